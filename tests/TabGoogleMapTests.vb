@@ -7,6 +7,7 @@ Imports LMHypKernelWrp9
 Imports NUnit.Framework
 
 Public Class TabGoogleMapTests
+    Private Const Washington As String = "38.8903694152832,-77.0319595336914"
     Private Const Instance As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
     Private m_map As OBJGoogleMap
     Private m_tab As TabGoogleMap
@@ -64,7 +65,7 @@ Public Class TabGoogleMapTests
     <TestCase("es-ES", "Madrid", "40.4202995300293,-3.70577001571655")>
     <TestCase("nl-NL", "Amsterdam", "52.373119354248,4.89318990707397")>
     <TestCase("fr-CA", "Paris", "48.8566667,2.3509871")>
-    <TestCase("it-IT", "Washington", "38.8903694152832,-77.0319595336914")>
+    <TestCase("it-IT", "Washington", Washington)>
     Public Sub OpeningANewMapShowsTheCulturesDefaultPlace(ByVal culture As String, ByVal address As String, ByVal latLng As String)
         Open(New OBJGoogleMap(), culture)
 
@@ -85,7 +86,7 @@ Public Class TabGoogleMapTests
     End Sub
 
     <TestCase("12", "1.5,2.5", "3.5,4.5", "PushUndoModifyObject GoogleMap1", "ReflectPropertyChange GoogleMap1")>
-    <TestCase("9", "38.8903694152832,-77.0319595336914", "38.8903694152832,-77.0319595336914")>
+    <TestCase("9", Washington, Washington)>
     Public Sub AMapMoveIsCommittedOnTheTimerTickWhenItChangesSomething(ByVal zoom As String, ByVal center As String, ByVal marker As String, ByVal ParamArray told As String())
         Open(New OBJGoogleMap())
         GetType(TabGoogleMap).GetField("m_strZoom", Instance).SetValue(m_tab, zoom)
@@ -132,7 +133,7 @@ Public Class TabGoogleMapTests
         m_box.Text = address
         KeyUp(Keys.Enter)
 
-        AssertPlace(address, "38.8903694152832,-77.0319595336914", "38.8903694152832,-77.0319595336914")
+        AssertPlace(address, Washington, Washington)
         AssertKernelTold("PushUndoModifyObject GoogleMap1")
     End Sub
 End Class
