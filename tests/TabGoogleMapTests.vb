@@ -64,7 +64,7 @@ Public Class TabGoogleMapTests
     <TestCase("de-DE", "Berlin", "52.5160713195801,13.3769798278809")>
     <TestCase("es-ES", "Madrid", "40.4202995300293,-3.70577001571655")>
     <TestCase("nl-NL", "Amsterdam", "52.373119354248,4.89318990707397")>
-    <TestCase("fr-CA", "Paris", "48.8566667,2.3509871")>
+    <TestCase("fr-FR", "Paris", "48.8566667,2.3509871")>
     <TestCase("it-IT", "Washington", Washington)>
     Public Sub OpeningANewMapShowsTheCulturesDefaultPlace(ByVal culture As String, ByVal address As String, ByVal latLng As String)
         Open(New OBJGoogleMap(), culture)
