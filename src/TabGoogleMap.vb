@@ -194,6 +194,8 @@ Public Class TabGoogleMap
             ShowMap()
             m_kernel.ReflectPropertyChange(m_objwrp.objectname)
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MsgBox(ex.Message)
         End Try
 
     End Sub
